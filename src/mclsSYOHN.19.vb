@@ -1,0 +1,222 @@
+Option Strict Off
+Option Explicit On
+
+Imports Oracle.DataAccess.Client
+
+Partial Public Class mclsSYOHN
+    '----------------------------------------------------------------------------
+    '   共通クラス生成
+    '----------------------------------------------------------------------------
+    'DBアクセス用
+    'メイトワーク
+    'DB共通
+
+    '----------------------------------------------------------------------------
+    '   変数定義
+    '----------------------------------------------------------------------------
+
+    '会社
+    '商品マスタワーク
+    '担当者
+
+
+    '****************************************************************************
+    '   機能        :   DBアクセス処理 for 商品マスタ(New & Old用)
+    '   備考        :
+    '                   引数に該当なしはNULL値で返す
+    '****************************************************************************
+    Public Function FncSQL_DataTable_Get_条件(ByRef DBTable As DataTable, ByVal intTENPO As Integer, _
+                                            ByVal intBUNRIFrom As Integer, ByVal intBUNRITo As Integer, _
+                                            ByVal intBUMONFrom As Integer, ByVal intBUMONTo As Integer) As Boolean
+        '       戻り値      :   正常(True),エラー有(False)
+        '*******************************
+        '   ﾛｰｶﾙ変数
+        '*******************************
+        Dim mblnRet As Boolean              'サブルーチンの戻り値（True or False）
+        Dim mstrSQL As String                   'SQL文（商品）
+
+        mblnRet = False
+
+        mstrSQL = ""
+
+        mstrSQL = " SELECT NVL(A.CD, 0) AS CD, NVL(A.NM, ' ') AS NM "
+
+        mstrSQL = mstrSQL & " FROM  SYOHN A , BUMON B"
+        mstrSQL = mstrSQL & " WHERE A.KAISYA = " & mintKaisya
+        mstrSQL = mstrSQL & "   AND A.TENPO  = " & intTENPO
+        mstrSQL = mstrSQL & "   AND B.GRUP   BETWEEN " & intBUNRIFrom & " AND " & intBUNRITo
+        mstrSQL = mstrSQL & "   AND A.BUMON  BETWEEN " & intBUMONFrom & " AND " & intBUMONTo
+        mstrSQL = mstrSQL & "   AND A.KAISYA  = B.KAISYA(+) "   '会社条件追加
+        mstrSQL = mstrSQL & "   AND A.BUMON   = B.CD(+) "
+        mstrSQL = mstrSQL & " ORDER BY 1"
+
+        DBTable.Clear()
+
+        Try
+            With mcmdMate
+                .CommandText = mstrSQL
+                .Connection = mcnnMate
+            End With
+
+            drdMate = mcmdMate.ExecuteReader
+
+            DBTable.Clear()
+            DBTable.Load(drdMate, LoadOption.OverwriteChanges)
+
+            mblnRet = True
+        Catch ex As Exception
+            mobjcommDB.psbログ出力ERR(mstrPGMID, mstrSQL, Nothing)
+
+            mblnRet = False
+        End Try
+
+        If drdMate.IsClosed = False Then drdMate.Close()
+
+        'サブルーチンの戻り値（True or False）を返す
+        Return mblnRet
+    End Function
+
+    '****************************************************************************
+    '   機能        :   DBアクセス処理 for 商品マスタ(New & Old用)
+    '   備考        :
+    '                   引数に該当なしはNULL値で返す
+    '****************************************************************************
+    Public Function FncSQL_DataTable_Get_条件_2(ByRef DBTable As DataTable, ByVal strTenpoSql As String, _
+                                                ByVal strKisetuSql As String, ByVal strDateSql As String) As Boolean
+        '       戻り値      :   正常(True),エラー有(False)
+        '*******************************
+        '   ﾛｰｶﾙ変数
+        '*******************************
+        Dim mblnRet As Boolean              'サブルーチンの戻り値（True or False）
+        Dim mstrSQL As String                   'SQL文（商品）
+
+        mblnRet = False
+
+        mstrSQL = ""
+
+        mstrSQL = " SELECT /*+  INDEX( SYOHN     PK_SYOHN )  */ NVL(TENPO, 0) AS TENPO , "
+        mstrSQL = mstrSQL & "       NVL(BUMON, 0) AS BUMON , "
+        mstrSQL = mstrSQL & "       NVL(CD, 0)    AS CD "
+        mstrSQL = mstrSQL & " FROM  SYOHN "
+        mstrSQL = mstrSQL & " WHERE KAISYA = " & mintKaisya
+
+        '条件追加
+        mstrSQL = mstrSQL & strTenpoSql
+        mstrSQL = mstrSQL & strKisetuSql
+        mstrSQL = mstrSQL & strDateSql
+
+        mstrSQL = mstrSQL & " ORDER BY 1 , 2 , 3 "
+
+        DBTable.Clear()
+
+        Try
+            With mcmdMate
+                .CommandText = mstrSQL
+                .Connection = mcnnMate
+            End With
+
+            drdMate = mcmdMate.ExecuteReader
+
+            DBTable.Clear()
+            DBTable.Load(drdMate, LoadOption.OverwriteChanges)
+
+            mblnRet = True
+        Catch ex As Exception
+            mobjcommDB.psbログ出力ERR(mstrPGMID, mstrSQL, Nothing)
+
+            mblnRet = False
+        End Try
+
+        If drdMate.IsClosed = False Then drdMate.Close()
+
+        'サブルーチンの戻り値（True or False）を返す
+        Return mblnRet
+    End Function
+
+    '****************************************************************************
+    '   機能        :   商品関連テーブル(SYOHN,SYOHNPR)更新処理
+    '                             及び -->LOG出力処理
+    '   備考        :
+    '****************************************************************************
+    Private Function fncsql_write_Exec(ByVal int処理 As Integer, ByVal strSQL As String) As Boolean
+        '   ﾛｰｶﾙ変数
+        '戻り値      :   正常(True),エラー有(False)
+
+        Dim lngRecordCnt As Integer         '処理件数
+
+        mtrnOracle = mcnnMate.BeginTransaction
+
+        Try
+            'SQL設定(オブジェクト生成)
+            With mcmdMate
+                .CommandType = CommandType.Text
+                .CommandText = strSQL
+                .Connection = mcnnMate
+            End With
+            'トランザクション作成
+            mcmdMate.Transaction = mtrnOracle
+
+            'SQL実行
+            lngRecordCnt = mcmdMate.ExecuteNonQuery()
+
+            'データコミット
+            mtrnOracle.Commit()
+
+            '処理結果記録 
+            If int処理 = 1 Then
+                mobjcommDB.psbログ出力("clsSYOHN,店舗ｺｰﾄﾞ:" & Format(mudtSYOHN(0).mintTENPO, "00000") & _
+                    " 商品ｺｰﾄﾞ:" & Format(mudtSYOHN(0).mlngCD, "00000000000000") & _
+                    " を商品マスターに新規登録しました。 担当者:" & Format(mlngTANTO, "00000"))
+            ElseIf int処理 = 2 Then
+                mobjcommDB.psbログ出力("clsSYOHN,店舗ｺｰﾄﾞ:" & Format(mudtSYOHN(0).mintTENPO, "00000") & _
+                    " 商品ｺｰﾄﾞ:" & Format(mudtSYOHN(0).mlngCD, "00000000000000") & _
+                    " を商品マスターに変更登録しました。 担当者:" & Format(mlngTANTO, "00000"))
+
+            ElseIf int処理 = 3 Then
+                mobjcommDB.psbログ出力("clsSYOHN,店舗ｺｰﾄﾞ:" & Format(mudtSYOHN(0).mintTENPO, "00000") & _
+                    " 商品ｺｰﾄﾞ:" & Format(mudtSYOHN(0).mlngCD, "00000000000000") & _
+                    " を商品マスターから削除しました。   担当者:" & Format(mlngTANTO, "00000"))
+
+            ElseIf int処理 = 9 Then
+                mobjcommDB.psbログ出力("clsSYOHN,商品マスターのレポートコードを " & Format(lngRecordCnt, "#0") & " 件クリアーしました。 担当者:" & Format(mlngTANTO, "00000"))
+
+            End If
+
+            '戻り値
+            fncsql_write_Exec = True
+
+        Catch ex As Exception
+            mtrnOracle.Rollback()
+
+            mobjcommDB.psbログ出力ERR(mstrPGMID, strSQL, Nothing)
+            '戻り値
+            fncsql_write_Exec = False
+        End Try
+    End Function
+    Public Function fnc商品_新規() As Boolean
+
+        Dim strSQL As String
+
+        strSQL = ""
+
+        '日付取得(システム日付取得)
+        mobjcommDB.pfcGetSysdate()
+
+        '-------------------------------------
+        '　商品新規処理
+        '-------------------------------------
+
+        'SQL文を作成
+        subSYOHN_Insert_SQL(strSQL)
+
+        '新規SQL実行（新規）
+        fnc商品_新規 = fncsql_write_Exec(1, strSQL)    '商品マスターに新規登録
+
+        '変更履歴ﾃﾞｰﾀ　新規処理
+        If fnc商品_新規 = True Then
+            fnc商品_新規 = Fnc商品変更履歴_処理(0)
+        End If
+
+    End Function
+
+End Class
