@@ -1,0 +1,51 @@
+Imports Oracle.DataAccess.Client
+
+' Makes a fresh database from db/schema.sql (and, when asked, LINK.db beside it) with a settings
+' file in a temporary folder, and hands back a connected mclsSYOHN, as a caller program has it.
+Friend Module TestDb
+
+    Friend Function fncConnect(Optional intMultipleTax As Integer = 0, Optional blnLink As Boolean = False) As mclsSYOHN
+        Dim strDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "clsSYOHN." & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(strDir)
+        subCreate(IO.Path.Combine(strDir, "MAIN.db"))
+        If blnLink Then subCreate(IO.Path.Combine(strDir, "LINK.db"))
+        Dim strIni As String = IO.Path.Combine(strDir, "clsSYOHN.ini")
+        IO.File.WriteAllText(strIni, "CONNECT=Data Source=" & IO.Path.Combine(strDir, "MAIN.db") & ";User Id=MATE;Password=MATE" & vbLf &
+                                     "MULTIPLETAX=" & intMultipleTax & vbLf)
+        Dim obj As New mclsSYOHN
+        obj.sub接続開始(strIni)
+        obj.sub商品_Clear_All()
+        Return obj
+    End Function
+
+    Private Sub subCreate(strFile As String)
+        IO.File.WriteAllBytes(strFile, New Byte() {})
+        Dim cnn As New OracleConnection()
+        cnn.ConnectionString = "Data Source=" & strFile
+        cnn.Open()
+        Dim cmd As New OracleCommand()
+        cmd.Connection = cnn
+        cmd.CommandText = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "schema.sql"))
+        cmd.ExecuteNonQuery()
+        cnn.Close()
+    End Sub
+
+    ' Runs SQL of the test's own on the object's connection.
+    Friend Function fncExec(obj As mclsSYOHN, strSQL As String) As Integer
+        Dim cmd As New OracleCommand()
+        cmd.Connection = obj.mcnnMate
+        cmd.CommandText = strSQL
+        Return cmd.ExecuteNonQuery()
+    End Function
+
+    ' The first column of the first row, or Nothing when there is no row.
+    Friend Function fncValue(obj As mclsSYOHN, strSQL As String) As Object
+        Dim cmd As New OracleCommand()
+        cmd.Connection = obj.mcnnMate
+        cmd.CommandText = strSQL
+        Dim drd As OracleDataReader = cmd.ExecuteReader()
+        fncValue = If(drd.Read(), drd.Item(0), Nothing)
+        drd.Close()
+    End Function
+
+End Module
