@@ -38,6 +38,12 @@ Friend Module TestDb
         Return cmd.ExecuteNonQuery()
     End Function
 
+    ' Puts one live SYOHN row in place: the key, DELDATE 0, and the extra columns and values given.
+    Friend Sub subSyohn(obj As mclsSYOHN, intKaisya As Integer, intTenpo As Integer, lngCd As Long, Optional strCols As String = "", Optional strValues As String = "")
+        fncExec(obj, "INSERT INTO SYOHN (KAISYA, TENPO, CD, DELDATE" & If(strCols = "", "", ", " & strCols) & ") VALUES (" &
+                     intKaisya & ", " & intTenpo & ", " & lngCd & ", 0" & If(strValues = "", "", ", " & strValues) & ")")
+    End Sub
+
     ' The first column of the first row, or Nothing when there is no row.
     Friend Function fncValue(obj As mclsSYOHN, strSQL As String) As Object
         Dim cmd As New OracleCommand()
