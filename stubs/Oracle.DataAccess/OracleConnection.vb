@@ -15,7 +15,9 @@ Public Class OracleConnection
         mcnnSqlite.Open()
         Dim strSQL As String = ""
         For Each strLink As String In Directory.GetFiles(Path.GetDirectoryName(Path.GetFullPath(strFile)), "*.db")
-            If Path.GetFullPath(strLink) <> Path.GetFullPath(strFile) Then
+            ' SQLite keeps the names main and temp for itself (a MAIN.db beside LINK.db is no link of it).
+            If Path.GetFullPath(strLink) <> Path.GetFullPath(strFile) AndAlso
+               Not {"MAIN", "TEMP"}.Contains(Path.GetFileNameWithoutExtension(strLink).ToUpperInvariant()) Then
                 strSQL &= "ATTACH DATABASE '" & strLink.Replace("'", "''") & "' AS " & Path.GetFileNameWithoutExtension(strLink) & ";"
             End If
         Next
