@@ -150,7 +150,7 @@ Partial Public Class mclsSYOHN
             If mbln有効(83) = True Then strSQL = strSQL & " ,HUKIN4S   = " & .mdecHUkin4S               '付随売上金額4(係数)
             If mbln有効(84) = True Then strSQL = strSQL & " ,HUKIN5    = " & .mdecHUkin5                    '付随売上金額5
             If mbln有効(85) = True Then strSQL = strSQL & " ,HUKIN5S   = " & .mdecHUkin5S               '付随売上金額5(係数)
-            If mbln有効(86) = True Then strSQL = strSQL & " ,HUKIN6　  = " & .mdecHUkin6                    '付随売上金額6
+            If mbln有効(86) = True Then strSQL = strSQL & " ,HUKIN6   = " & .mdecHUkin6                    '付随売上金額6
             If mbln有効(87) = True Then strSQL = strSQL & " ,HUKIN6S   = " & .mdecHUkin6S               '付随売上金額6(係数)
             If mbln有効(88) = True Then strSQL = strSQL & " ,HUKIN7    = " & .mdecHUkin7                    '付随売上金額7
             If mbln有効(89) = True Then strSQL = strSQL & " ,HUKIN7S   = " & .mdecHUkin7S               '付随売上金額7(係数)
