@@ -1,8 +1,8 @@
 ' Stand-in for the Oracle server's SQL dialect: puts the Oracle forms that the library sends into
 ' SQLite's. TABLE@LINK reads the attached database LINK; SEQ.NEXTVAL counts up the one-row table
 ' SEQ; FROM DUAL is dropped; X.col(+) makes X a LEFT JOIN on every condition that marks it;
-' ROWNUM limits the rows of its block (before any grouping); MERGE becomes UPDATE … FROM and
-' INSERT … SELECT … WHERE NOT EXISTS.
+' ROWNUM limits the rows of its block (before any grouping); ORDER BY puts NULLs where Oracle does;
+' MERGE becomes UPDATE … FROM and INSERT … SELECT … WHERE NOT EXISTS.
 Friend Module OracleSql
 
     Private Const C_OUTER As Char = ChrW(1)
@@ -61,6 +61,7 @@ Friend Module OracleSql
 
     ' Rewrites every parenthesised part first, then each SELECT of a UNION at this level.
     Private Function fncRewrite(strSQL As String) As String
+        strSQL = fncNulls(strSQL)
         Dim strMask As String = fncMask(strSQL)
         Dim sb As New Text.StringBuilder()
         Dim intPos As Integer = 0
@@ -132,6 +133,15 @@ Friend Module OracleSql
             End If
         End If
         Return strSQL.Substring(0, intFrom) & strFrom & strWhere & strTail
+    End Function
+
+    ' As in Oracle, NULLs sort last going up and first going down.
+    Private Function fncNulls(strSQL As String) As String
+        Dim mOrder As Match = Regex.Match(fncMask(strSQL), "\bORDER\s+BY\b", C_OPT)
+        If Not mOrder.Success Then Return strSQL
+        Dim intPos As Integer = mOrder.Index + mOrder.Length
+        Return strSQL.Substring(0, intPos) & String.Join(",", fncSplit(strSQL.Substring(intPos), ",").Select(
+            Function(s) s.TrimEnd() & If(Regex.IsMatch(s, "\bDESC\s*$", C_OPT), " NULLS FIRST ", " NULLS LAST ")))
     End Function
 
     Private Function fncAlias(strItem As String) As String
