@@ -325,7 +325,8 @@ Partial Public Class mclsSYOHN
         ' statement agree.
         dtmNow = Now
 
-        ' 行転送用にカラムを変更
+        ' 行転送用にカラムを変更（共有のカラム一覧は変えず、同名のローカルの写しを変える）
+        Dim mstrColNmSyhSelMrg As String = Me.mstrColNmSyhSelMrg, mstrColNmSyhUpdMrg As String = Me.mstrColNmSyhUpdMrg, mstrColNmSyhInsMrg As String = Me.mstrColNmSyhInsMrg
         mstrColNmSyhSelMrg = mstrColNmSyhSelMrg.Replace("C.TENPO", mintTenpo.ToString() + " AS TENPO ")
 
         ' 日付項目以外は取得してきたコードを利用する

@@ -19,7 +19,8 @@ Public Class OracleConnection
                 strSQL &= "ATTACH DATABASE '" & strLink.Replace("'", "''") & "' AS " & Path.GetFileNameWithoutExtension(strLink) & ";"
             End If
         Next
-        strSQL &= "CREATE TEMP VIEW USER_TAB_COLUMNS AS SELECT M.name AS TABLE_NAME, C.name AS COLUMN_NAME, C.cid + 1 AS COLUMN_ID" &
+        ' COLUMN_NAME is an expression: a bare pragma_table_info column has no metadata for DataTable.Load.
+        strSQL &= "CREATE TEMP VIEW USER_TAB_COLUMNS AS SELECT M.name AS TABLE_NAME, C.name || '' AS COLUMN_NAME, C.cid + 1 AS COLUMN_ID" &
                   " FROM main.sqlite_master M, pragma_table_info(M.name) C WHERE M.type = 'table'"
         Using cmd As New SqliteCommand(strSQL, mcnnSqlite)
             cmd.ExecuteNonQuery()
