@@ -382,8 +382,8 @@ Partial Public Class mclsSYOHN
                     mudtSYOHN(i).mlngOYACD = .Item("OYACD")
                     mudtSYOHN(i).mintMKUBN = .Item("MKUBN")
                     mudtSYOHN(i).mintFPOINT = .Item("FPOINT")
-                    strSQLBuf += ",NVL(MEMO2     ,' '  ) AS MEMO2 "   'メモ2
-                    strSQLBuf += ",NVL(MEMO3     ,' '  ) AS MEMO3 "   'メモ3
+                    mudtSYOHN(i).mstrMemo2 = .Item("MEMO2")                                        'メモ2
+                    mudtSYOHN(i).mstrMemo3 = .Item("MEMO3")                                        'メモ3
                     mudtSYOHN(i).mintTAXNO_D = .Item("TAXNO_D")
                     mudtSYOHN(i).mintTAXNO = .Item("TAXNO")
                     mudtSYOHN(i).mintTAXNO2 = .Item("TAXNO2")
