@@ -347,7 +347,7 @@ Partial Public Class mclsSYOHN
                 strSQL = strSQL & " ,HUKIN5S   = " & .mdecHUkin5S
             End If
             If mbln有効(86) = True Then
-                strSQL = strSQL & " ,HUKIN6　  = " & .mdecHUkin6
+                strSQL = strSQL & " ,HUKIN6   = " & .mdecHUkin6
             End If
             If mbln有効(87) = True Then
                 strSQL = strSQL & " ,HUKIN6S   = " & .mdecHUkin6S
