@@ -193,20 +193,20 @@ Partial Public Class mclsSYOHN
         ' Dividing by 10 drops the last digit before adding 1. For example, 4900000000017 becomes
         ' 490000000001, and the next candidate is 490000000002.
         FncAuto_JAN_Get = FncAuto_JAN_Get \ 10
-        While FncAuto_JAN_Get <= janTo
+        While FncAuto_JAN_Get < janTo \ 10
             FncAuto_JAN_Get = FncAuto_JAN_Get + 1
             'cls共通
             With mobjJAN管理
                 .mlngInJAN = FncAuto_JAN_Get
                 .fncＪＡＮ_Chk_Add()
                 mlngCd = .mlngOutJAN
-                If fncSyohn_Check_All() = False Then
+                If .mlngOutJAN <= janTo AndAlso fncSyohn_Check_All() = False Then
                     Return .mlngOutJAN
                 End If
             End With
         End While
 
-        ' This is reached only after every candidate up to janTo is in use.
+        ' This is reached once every code up to janTo, check digit included, is in use.
         Throw New Exception("商品CDを自動採番することができません。")
     End Function
 
