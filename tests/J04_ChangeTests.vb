@@ -10,7 +10,7 @@ Public Class J04_ChangeTests
         With obj.mudtSYOHN(0)
             .mintKAISYA = 1 : .mintTENPO = 1 : .mlngCD = 100
             .mstrNM = "新名" : .mstrKANA = "ｼﾝ" : .mdecHUkin6 = 880
-            .mintDELDATE = 0 : .mintTNMTNO = 9 : .mstrPGMID = "F2002"
+            .mintDELDATE = 20240505 : .mintTNMTNO = 9 : .mstrPGMID = "F2002"
         End With
         obj.mbln有効(5) = True
         obj.mbln有効(86) = True
@@ -28,6 +28,7 @@ Public Class J04_ChangeTests
         Assert.Equal(CDec(obj.mobjcommDB.mintSYSDATE), fncValue(obj, "SELECT HENDATE" & strKey))
         Assert.Equal(CDec(obj.mobjcommDB.mintSYSDATE), fncValue(obj, "SELECT KOSDATE" & strKey))
         Assert.Equal(CDec(obj.mobjcommDB.mintSYSDATE_Time), fncValue(obj, "SELECT KOSTIME" & strKey))
+        Assert.Equal(20240505D, fncValue(obj, "SELECT DELDATE" & strKey))
         Assert.Equal(9D, fncValue(obj, "SELECT TNMTNO" & strKey))
         Assert.Equal("F2002", fncValue(obj, "SELECT PGMID" & strKey))
         Assert.Equal("他店", fncValue(obj, "SELECT NM FROM SYOHN WHERE TENPO = 2"))
