@@ -1,9 +1,5 @@
 Public Class J08_CostPriceTests
 
-    Private Function fncDec(obj As mclsSYOHN, strSQL As String) As Decimal
-        Return CDec(fncValue(obj, strSQL))
-    End Function
-
     <Fact>
     Public Sub 原価変更は会社の全店の同じ商品に小数のまま入りZDKEIを計算し直す()
         Dim obj As mclsSYOHN = fncConnect()

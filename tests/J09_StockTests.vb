@@ -1,9 +1,5 @@
 Public Class J09_StockTests
 
-    Private Function fncDec(obj As mclsSYOHN, strSQL As String) As Decimal
-        Return CDec(fncValue(obj, strSQL))
-    End Function
-
     ' The row a caller hands to Fnc商品在庫_設定.
     Private Function fncRow(intTenpo As Integer, lngCd As Long, blnFlag As Boolean, decZKOSU As Decimal, decZDKEI As Decimal, decZUKEI As Decimal) As DataRow
         Dim dtb As New DataTable

@@ -1,9 +1,5 @@
 Public Class J10_StoreFixedTests
 
-    Private Function fncDec(obj As mclsSYOHN, strSQL As String) As Decimal
-        Return CDec(fncValue(obj, strSQL))
-    End Function
-
     Private Sub subRow(obj As mclsSYOHN, intKaisya As Integer, intTenpo As Integer, lngCd As Long, strZ As String, intDelDate As Integer)
         fncExec(obj, "INSERT INTO SYOHN (KAISYA, TENPO, CD, ZKOSU, ZDKEI, ZUKEI, DELDATE) VALUES (" &
                      intKaisya & ", " & intTenpo & ", " & lngCd & ", " & strZ & ", " & intDelDate & ")")

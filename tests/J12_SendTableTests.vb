@@ -1,16 +1,4 @@
-Imports Oracle.DataAccess.Client
-
 Public Class J12_SendTableTests
-
-    ' The first column of every row, joined with commas.
-    Private Function fncRows(obj As mclsSYOHN, strSQL As String) As String
-        Dim cmd As New OracleCommand()
-        cmd.Connection = obj.mcnnMate
-        cmd.CommandText = strSQL
-        Dim dtb As New DataTable
-        dtb.Load(cmd.ExecuteReader())
-        Return String.Join(",", dtb.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()))
-    End Function
 
     Private Sub subSSyohn(obj As mclsSYOHN, strValues As String)
         fncExec(obj, "INSERT INTO SSYOHN (KAISYA, TENPO, CD, NM, DELFLAG) VALUES (" & strValues & ")")

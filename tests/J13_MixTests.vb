@@ -1,16 +1,4 @@
-Imports Oracle.DataAccess.Client
-
 Public Class J13_MixTests
-
-    ' The first column of every row, joined with commas.
-    Private Function fncRows(obj As mclsSYOHN, strSQL As String) As String
-        Dim cmd As New OracleCommand()
-        cmd.Connection = obj.mcnnMate
-        cmd.CommandText = strSQL
-        Dim dtb As New DataTable
-        dtb.Load(cmd.ExecuteReader())
-        Return String.Join(",", dtb.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()))
-    End Function
 
     <Fact>
     Public Sub 商品複数MIX_getは店舗のミックスの商品をメモ2メモ3まで読む()

@@ -1,12 +1,5 @@
 Public Class J18_ListTests
 
-    ' The values of one column, joined with commas, in the table's order (sorted when the SQL has no ORDER BY).
-    Private Function fncCol(tbl As DataTable, strCol As String, Optional blnSort As Boolean = False) As String
-        Dim lst = tbl.Rows.Cast(Of DataRow)().Select(Function(r) r(strCol).ToString()).ToList()
-        If blnSort Then lst.Sort()
-        Return String.Join(",", lst)
-    End Function
-
     <Fact>
     Public Sub 部門分類の範囲で商品一覧と件数を得る()
         Dim obj As mclsSYOHN = fncConnect()
@@ -23,7 +16,7 @@ Public Class J18_ListTests
 
         Assert.True(obj.FncSQL_DataTable_Get_条件(tbl, 1, 0, 9, 0, 9999))
         Assert.Equal("1001,1002", fncCol(tbl, "CD"))
-        Assert.Equal("A, ", fncCol(tbl, "NM"))
+        Assert.Equal("A,", fncCol(tbl, "NM"))
         Assert.True(obj.FncSQL_DataTable_Get_条件_100(tbl, 1, 2, 2, 0, 9999))
         Assert.Equal("1002", fncCol(tbl, "CD"))
         Assert.Equal(1, obj.FncSyohn_Kosu_Check(1, 0, 9, 10, 10))
@@ -70,7 +63,7 @@ Public Class J18_ListTests
 
         ' 季節 1 つは =、複数は IN
         Assert.True(obj.FncSQL_DataTable_Get_条件_F7022HT(tbl, 1, 2, 10, 10, 5, 5, {1}))
-        Assert.Equal("3001,3006,3007", fncCol(tbl, "JAN", True))
+        Assert.Equal("3001,3006,3007", fncCol(tbl, "JAN", "JAN"))
         Assert.True(obj.FncSQL_DataTable_Get_条件_F7022HT(tbl, 0, 99999, 0, 9999, 0, 999999999, {1, 2}))
         Assert.Equal(8, tbl.Rows.Count)
 

@@ -17,11 +17,6 @@ Public Class J19_MakerSearchTests
         Return obj
     End Function
 
-    ' The values of one column, in the rows' order, joined with commas.
-    Private Function fncCol(dt As DataTable, strCol As String) As String
-        Return String.Join(",", dt.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(strCol)).Trim()))
-    End Function
-
     <Fact>
     Public Sub メーカー品番で商品を探し代表商品とカラーサイズを得る()
         Dim obj As mclsSYOHN = fncData()

@@ -14,11 +14,6 @@ Public Class J20_ReportListTests
         Return obj
     End Function
 
-    ' The values of one column, in the rows' order (sorted by strSort when given), joined with commas.
-    Private Function fncCol(dt As DataTable, strCol As String, Optional strSort As String = "") As String
-        Return String.Join(",", dt.Select("", strSort).Select(Function(r) CStr(r(strCol)).Trim()))
-    End Function
-
     <Fact>
     Public Sub 帳票の一覧を全条件で得る()
         Dim obj As mclsSYOHN = fncData()

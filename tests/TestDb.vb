@@ -54,4 +54,23 @@ Friend Module TestDb
         drd.Close()
     End Function
 
+    Friend Function fncDec(obj As mclsSYOHN, strSQL As String) As Decimal
+        Return CDec(fncValue(obj, strSQL))
+    End Function
+
+    ' The first column of every row, joined with commas.
+    Friend Function fncRows(obj As mclsSYOHN, strSQL As String) As String
+        Dim cmd As New OracleCommand()
+        cmd.Connection = obj.mcnnMate
+        cmd.CommandText = strSQL
+        Dim dt As New DataTable
+        dt.Load(cmd.ExecuteReader())
+        Return fncCol(dt, dt.Columns(0).ColumnName)
+    End Function
+
+    ' The values of one column, in the rows' order (sorted by strSort when given), joined with commas.
+    Friend Function fncCol(dt As DataTable, strCol As String, Optional strSort As String = "") As String
+        Return String.Join(",", dt.Select("", strSort).Select(Function(r) r(strCol).ToString().Trim()))
+    End Function
+
 End Module
