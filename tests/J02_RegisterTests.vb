@@ -11,6 +11,8 @@ Public Class J02_RegisterTests
         With obj.mudtSYOHN(0)
             .mintKAISYA = 1 : .mintTENPO = 1 : .mlngCD = 100
             .mstrNM = "新商品" : .mdecUKIN = 198 : .mintTNMTNO = 3 : .mstrPGMID = "F1001"
+            ' Quoted values that look like Oracle forms (a link, a sequence, DUAL, an outer join).
+            .mstrMEMO = "問合せ info@example.jp S.NEXTVAL FROM DUAL A.CD(+)" : .mstrGAZOU = "img/ブレンド@2x.png"
         End With
         Return obj
     End Function
@@ -25,6 +27,8 @@ Public Class J02_RegisterTests
         Assert.Equal(CDec(obj.mobjcommDB.mintSYSDATE), fncValue(obj, "SELECT SETDATE" & strKey))
         Assert.Equal(CDec(obj.mobjcommDB.mintSYSDATE), fncValue(obj, "SELECT KOSDATE" & strKey))
         Assert.Equal("F1001", fncValue(obj, "SELECT PGMID" & strKey))
+        Assert.Equal("問合せ info@example.jp S.NEXTVAL FROM DUAL A.CD(+)", fncValue(obj, "SELECT MEMO" & strKey))
+        Assert.Equal("img/ブレンド@2x.png", fncValue(obj, "SELECT GAZOU" & strKey))
         Assert.Equal("他店", fncValue(obj, "SELECT NM FROM SYOHN WHERE TENPO = 2"))
         Assert.Equal(0D, fncValue(obj, "SELECT COUNT(*) FROM SYOHNPR"))
     End Sub

@@ -8,9 +8,15 @@ Friend Module OracleSql
     Private Const C_OUTER As Char = ChrW(1)
     Private Const C_OPT As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
 
-    ' The statements to run in turn; the last one gives the answer.
+    ' The statements to run in turn; the last one gives the answer. Quoted values are set aside
+    ' as '0', '1', … while the statement is rewritten, and put back as given.
     Friend Function fncTranslate(strSQL As String) As List(Of String)
         Dim lstSQL As New List(Of String)
+        Dim lstQuote As New List(Of String)
+        strSQL = Regex.Replace(strSQL, "'(?:[^']|'')*'", Function(m)
+                                                             lstQuote.Add(m.Value)
+                                                             Return "'" & (lstQuote.Count - 1) & "'"
+                                                         End Function)
         strSQL = Regex.Replace(strSQL, "\b(\w+)@(\w+)\b", "$2.$1")
         For Each mSeq As Match In Regex.Matches(strSQL, "\b(\w+)\.NEXTVAL\b", C_OPT)
             lstSQL.Add("UPDATE " & mSeq.Groups(1).Value & " SET NEXTVAL = NEXTVAL + 1")
@@ -32,7 +38,7 @@ Friend Module OracleSql
         Else
             lstSQL.Add(fncRewrite(strSQL))
         End If
-        Return lstSQL
+        Return lstSQL.Select(Function(s) Regex.Replace(s, "'(\d+)'", Function(m) lstQuote(CInt(m.Groups(1).Value)))).ToList()
     End Function
 
     ' The text with string literals and everything inside the outer parentheses blanked, so that
