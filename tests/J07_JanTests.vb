@@ -14,11 +14,17 @@ Public Class J07_JanTests
     Public Sub 範囲の最大コードの次を採番する()
         Dim obj As mclsSYOHN = fncConnect()
         obj.mintKaisya = 1
+        ' A second object of the caller's program, on the same database.
+        Dim obj2 As New mclsSYOHN
+        obj2.sub接続開始(obj.mobjcommDB.mstrPATH)
         Assert.Equal(4900000000016L, obj.FncAuto_JAN_Get(4900000000000L, 4900000000099L))
         subSyohn(obj, 1, 1, 4900000000016L)
         subSyohn(obj, 2, 1, 4900000000047L)
         subSyohn(obj, 1, 1, 4900000001000L)
         Assert.Equal(4900000000023L, obj.FncAuto_JAN_Get(4900000000000L, 4900000000099L))
+        ' The reader that the call leaves open blocks no write of obj2, as on Oracle.
+        subSyohn(obj2, 1, 1, 4900000000023L)
+        Assert.Equal(4900000000030L, obj.FncAuto_JAN_Get(4900000000000L, 4900000000099L))
     End Sub
 
     <Fact>

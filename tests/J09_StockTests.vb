@@ -82,6 +82,7 @@ Public Class J09_StockTests
     <Fact>
     Public Sub 在庫取得_ALLは商品の全店を店名付きで並べる()
         Dim obj As mclsSYOHN = fncConnect()
+        subSyohn(obj, 1, 0, 100, "ZKOSU", "2")
         subSyohn(obj, 1, 1, 100, "ZKOSU", "3")
         subSyohn(obj, 1, 9, 100, "ZKOSU", "4.5")
         subSyohn(obj, 1, 1, 200, "ZKOSU", "5")
@@ -91,12 +92,10 @@ Public Class J09_StockTests
         obj.mlngCd = 100
         Dim dtb As New DataTable
         Assert.True(obj.Fnc在庫取得_ALL(dtb))
-
-        Dim rows = dtb.Select("", "TENPO")
-        Assert.Equal(2, rows.Length)
-        Assert.Equal({1D, 9D}, {rows(0)("TENPO"), rows(1)("TENPO")})
-        Assert.Equal({"HONTEN", "0"}, {rows(0)("TENPONM").ToString(), rows(1)("TENPONM").ToString()})
-        Assert.Equal({3D, 4.5D}, {rows(0)("ZKOSU"), rows(1)("ZKOSU")})
+        ' NVL(B.NM, 0) is text, as B.NM is, though the first row's name is missing.
+        Assert.Equal("0,1,9", fncCol(dtb, "TENPO", "TENPO"))
+        Assert.Equal("0,HONTEN,0", fncCol(dtb, "TENPONM", "TENPO"))
+        Assert.Equal("2,3,4.5", fncCol(dtb, "ZKOSU", "TENPO"))
     End Sub
 
     <Fact>

@@ -21,7 +21,9 @@ Public Class OracleCommand
         For intI As Integer = 0 To lstSQL.Count - 2
             fncCommand(lstSQL(intI)).ExecuteNonQuery()
         Next
-        Return New OracleDataReader(fncCommand(lstSQL(lstSQL.Count - 1)).ExecuteReader())
+        Using cmd As SqliteCommand = fncCommand(lstSQL(lstSQL.Count - 1))
+            Return New OracleDataReader(cmd.ExecuteReader())
+        End Using
     End Function
 
     Private Function fncCommand(strSQL As String) As SqliteCommand
