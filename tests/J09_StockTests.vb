@@ -92,10 +92,13 @@ Public Class J09_StockTests
         obj.mlngCd = 100
         Dim dtb As New DataTable
         Assert.True(obj.Fnc在庫取得_ALL(dtb))
+
+        Dim rows = dtb.Select("", "TENPO")
+        Assert.Equal(3, rows.Length)
+        Assert.Equal({0D, 1D, 9D}, {rows(0)("TENPO"), rows(1)("TENPO"), rows(2)("TENPO")})
         ' NVL(B.NM, 0) is text, as B.NM is, though the first row's name is missing.
-        Assert.Equal("0,1,9", fncCol(dtb, "TENPO", "TENPO"))
-        Assert.Equal("0,HONTEN,0", fncCol(dtb, "TENPONM", "TENPO"))
-        Assert.Equal("2,3,4.5", fncCol(dtb, "ZKOSU", "TENPO"))
+        Assert.Equal({"0", "HONTEN", "0"}, {rows(0)("TENPONM"), rows(1)("TENPONM"), rows(2)("TENPONM")})
+        Assert.Equal({2D, 3D, 4.5D}, {rows(0)("ZKOSU"), rows(1)("ZKOSU"), rows(2)("ZKOSU")})
     End Sub
 
     <Fact>
