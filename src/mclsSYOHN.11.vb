@@ -335,7 +335,7 @@ Partial Public Class mclsSYOHN
 
         Dim strSQL As String = ""
 
-        strSQL = " SELECT "
+        strSQL = " SELECT * FROM ( SELECT "
         ' NVL keeps every column non-null, so the .Item assignments below never receive DBNull.
         ' Missing numbers become 0 and missing text becomes a single space.
         strSQL = strSQL & "  NVL(A.ZKOSU, 0 ) AS ZKOSU "
@@ -366,15 +366,16 @@ Partial Public Class mclsSYOHN
         ' be built before that reset.
         If mintTenpo > 0 Then
             strSQL = strSQL & "   AND A.TENPO  = " & mintTenpo
+        Else
+            strSQL = strSQL & "   AND A.ZKOSU  > 0 "
         End If
         strSQL = strSQL & "   AND A.CD     = " & mlngCd
         ' The (+) outer join keeps the product row even when no supplier matches. SOUGAKU, TAXKUBN
         ' and CYOUAI then read as 0.
         strSQL = strSQL & "   AND A.KAISYA  = B.KAISYA(+) "
         strSQL = strSQL & "   AND A.SIIRE   = B.CD(+) "
-        ' ROWNUM = 1 limits the read to a single row.
-        strSQL = strSQL & "   AND ROWNUM = 1 "
-        strSQL = strSQL & "   ORDER BY A.TENPO "
+        ' ROWNUM = 1 outside the sorted query keeps the first store's row.
+        strSQL = strSQL & "   ORDER BY A.TENPO ) WHERE ROWNUM = 1 "
 
         sub商品_Clear_All()
         ' These are cleared first so that a read with no matching row leaves stock and store at 0,

@@ -24,7 +24,7 @@ Partial Public Class mclsSYOHN
         blnRET = True
 
         strSQL = ""
-        strSQL = " SELECT "
+        strSQL = " SELECT * FROM ( SELECT "
         strSQL = strSQL & "  NVL(A.ZKOSU, 0 ) AS ZKOSU "
         strSQL = strSQL & " ,NVL(A.UKIN , 0 ) AS UKIN  "
         strSQL = strSQL & " ,NVL(A.UKINS, 0 ) AS UKINS "
@@ -68,9 +68,8 @@ Partial Public Class mclsSYOHN
 
         strSQL = strSQL & "   AND A.KAISYA  = B.KAISYA(+) "
         strSQL = strSQL & "   AND A.SIIRE   = B.CD(+) "
-        strSQL = strSQL & "   AND ROWNUM = 1 "
 
-        strSQL = strSQL & "   ORDER BY A.TENPO "
+        strSQL = strSQL & "   ORDER BY A.TENPO ) WHERE ROWNUM = 1 "
 
         sub商品_Clear_All()
 

@@ -68,7 +68,7 @@ Partial Public Class mclsSYOHN
 
         ' NVL turns null codes into 0 and null names into a single space, so these columns
         ' never carry DBNull.
-        strSQL = " SELECT NVL(A.CD, 0) AS CD, NVL(A.NM, ' ') AS NM "
+        strSQL = " SELECT * FROM ( SELECT NVL(A.CD, 0) AS CD, NVL(A.NM, ' ') AS NM "
         strSQL = strSQL & " FROM  SYOHN A , BUMON B"
         strSQL = strSQL & " WHERE A.KAISYA = " & mintKaisya
         strSQL = strSQL & "   AND A.TENPO  = " & intTENPO
@@ -76,11 +76,9 @@ Partial Public Class mclsSYOHN
         strSQL = strSQL & "   AND A.BUMON  BETWEEN " & intBUMONFrom & " AND " & intBUMONTo
         strSQL = strSQL & "   AND A.KAISYA  = B.KAISYA(+) "
         strSQL = strSQL & "   AND A.BUMON   = B.CD(+) "
-        ' Oracle applies ROWNUM before ORDER BY. This returns up to 100 matching rows in
-        ' whatever order they are read and sorts only those, which need not be the 100 lowest
-        ' codes.
-        strSQL = strSQL & "   AND ROWNUM <= 100 "
-        strSQL = strSQL & " ORDER BY 1"
+        ' Oracle applies ROWNUM before ORDER BY, so the rows are sorted first and ROWNUM outside
+        ' keeps the 100 lowest codes.
+        strSQL = strSQL & " ORDER BY 1 ) WHERE ROWNUM <= 100 "
 
         ' The table is cleared before the Try, so a failed query leaves the caller an empty
         ' table rather than rows from an earlier call.
@@ -712,9 +710,8 @@ Partial Public Class mclsSYOHN
             Case 36     ''商品変更日入力
                 ''SQL文の編成
                 blnRet = Fnc取引日付更新(2, intDate)
-                ' The ESDATE update runs even when the SSDATE update returned False, and only
-                ' its result is returned.
-                blnRet = Fnc取引日付更新(3, intDate)
+                ' The ESDATE update runs only after the SSDATE update succeeds.
+                If blnRet Then blnRet = Fnc取引日付更新(3, intDate)
         End Select
         Return (blnRet)
 

@@ -186,4 +186,23 @@ Public Class J09_StockTests
         Assert.Equal({"H0", "11"}, {obj.mudtSYOHN(0).mstrHINBAN, obj.mudtSYOHN(0).mintHINBAN_N.ToString()})
     End Sub
 
+    <Fact>
+    Public Sub 在庫売価原価取得は店の指定がなければ先頭の店を読む()
+        Dim obj As mclsSYOHN = fncConnect()
+        ' Stored out of store order: store 3 first.
+        subSyohn(obj, 1, 3, 100, "ZKOSU, UKIN", "7, 300")
+        subSyohn(obj, 1, 1, 100, "ZKOSU, UKIN", "0, 100")
+        subSyohn(obj, 1, 2, 100, "ZKOSU, UKIN", "5, 200")
+        obj.mintKaisya = 1
+        obj.mlngCd = 100
+        ' The first store with stock.
+        obj.mintTenpo = 0
+        Assert.True(obj.Fnc在庫売価原価取得())
+        Assert.Equal({5D, 2D, 200D}, {obj.mdecZKOSU, CDec(obj.mintTenpo), obj.mudtSYOHN(0).mdecUKIN})
+        ' The first store, stock or not.
+        obj.mintTenpo = 0
+        Assert.True(obj.Fnc在庫売価原価取得_F8043SN())
+        Assert.Equal({0D, 1D, 100D}, {obj.mdecZKOSU, CDec(obj.mintTenpo), obj.mudtSYOHN(0).mdecUKIN})
+    End Sub
+
 End Class

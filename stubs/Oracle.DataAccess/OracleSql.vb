@@ -1,8 +1,8 @@
 ' Stand-in for the Oracle server's SQL dialect: puts the Oracle forms that the library sends into
 ' SQLite's. TABLE@LINK reads the attached database LINK; SEQ.NEXTVAL counts up the one-row table
 ' SEQ; FROM DUAL is dropped; X.col(+) makes X a LEFT JOIN on every condition that marks it;
-' ROWNUM limits the rows of its block (before any grouping); ORDER BY puts NULLs where Oracle does;
-' MERGE becomes UPDATE … FROM and INSERT … SELECT … WHERE NOT EXISTS.
+' ROWNUM limits the rows of its block (before any grouping or sorting); ORDER BY puts NULLs where
+' Oracle does; MERGE becomes UPDATE … FROM and INSERT … SELECT … WHERE NOT EXISTS.
 Friend Module OracleSql
 
     Private Const C_OUTER As Char = ChrW(1)
@@ -134,6 +134,12 @@ Friend Module OracleSql
                 ' As in Oracle, the rows are limited before they are grouped or counted.
                 strFrom = " (SELECT * FROM " & strFrom & strWhere & " LIMIT " & intRownum & ") " & fncAlias(lstFrom(0)) & " "
                 strWhere = " "
+            ElseIf mEnd.Success AndAlso mEnd.Value.ToUpper().StartsWith("ORDER") Then
+                ' As in Oracle, the rows are limited before they are sorted: the first n as stored,
+                ' then only those sorted by the block's terms, named as the columns it gives.
+                Return strSQL.Substring(0, mSelect.Index) & "SELECT * FROM (" & strSQL.Substring(mSelect.Index, intFrom - mSelect.Index) &
+                       strFrom & strWhere & " ORDER BY " & fncAlias(lstFrom(0)) & ".ROWID LIMIT " & intRownum & ") " &
+                       Regex.Replace(strTail, "\b\w+\.(\w+)", "$1")
             Else
                 strTail &= " LIMIT " & intRownum
             End If
