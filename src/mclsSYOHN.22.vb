@@ -19,14 +19,13 @@ Partial Public Class mclsSYOHN
 
         strSQL = ""
         strSQL &= "UPDATE SYOHN "
-        strSQL &= "   SET SSDATE = "
-        ' Takes the start date of whichever other store row Oracle returns first. With no
-        ' ORDER BY, the pick among several stores is not fixed. This overwrites SSDATE
-        ' whatever it held, and with no other store row the subquery yields NULL.
-        strSQL &= "    ( SELECT SSDATE FROM SYOHN " & " WHERE KAISYA = " & int会社
+        strSQL &= "   SET SSDATE = NVL("
+        ' Takes the earliest positive start date of the other store rows. With no such row the
+        ' subquery yields NULL and SSDATE keeps what it held.
+        strSQL &= "    ( SELECT MIN(SSDATE) FROM SYOHN " & " WHERE KAISYA = " & int会社
         strSQL &= "         AND TENPO != " & intTENPO
         strSQL &= "         AND CD = " & lngCD
-        strSQL &= "         AND ROWNUM = 1 ) "
+        strSQL &= "         AND SSDATE > 0 ), SSDATE) "
         strSQL &= "   WHERE KAISYA = " & int会社
         strSQL &= "     AND TENPO  = " & intTENPO
         strSQL &= "     AND CD     = " & lngCD

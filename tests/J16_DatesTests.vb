@@ -70,6 +70,19 @@ Public Class J16_DatesTests
         Assert.Equal({20240101, 20240401}, {fncD(obj, "SSDATE", 2, 100), fncD(obj, "ESDATE", 2, 100)})
         Assert.Equal({20240101, 20240301}, {fncD(obj, "SSDATE", 1, 100), fncD(obj, "ESDATE", 1, 100)})
         Assert.Equal(0, fncD(obj, "SSDATE", 2, 200))
+
+        ' No other store keeps its own date; of several, the earliest.
+        subRow(obj, 2, 300, 20240105, 0)
+        subRow(obj, 1, 400, 20240301, 0)
+        subRow(obj, 3, 400, 20240101, 0)
+        subRow(obj, 4, 400, 0, 0)
+        subRow(obj, 2, 400, 0, 0)
+        obj.mtrnOracle = obj.mcnnMate.BeginTransaction()
+        Assert.True(obj.Fnc店頭投入日_Syori_IDO(20240401, 2, 1, 300))
+        Assert.True(obj.Fnc店頭投入日_Syori_IDO(20240401, 2, 1, 400))
+        obj.mtrnOracle.Commit()
+        Assert.Equal(20240105, fncD(obj, "SSDATE", 2, 300))
+        Assert.Equal(20240101, fncD(obj, "SSDATE", 2, 400))
     End Sub
 
     <Fact>
