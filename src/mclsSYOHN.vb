@@ -134,10 +134,14 @@ Partial Public Class mclsSYOHN
         'JAN自動採番
 
         Dim lngJAN As Long = 0
+        Dim lngFirst As Long = 0
         FncAuto_JAN_Get = 0
-        ' This repeats until FncJAN_Get returns True, with no limit on the number of attempts.
-        Do
-        Loop Until FncJAN_Get(intJan_Head, lngJAN)
+        ' This repeats until FncJAN_Get returns True, and throws once the sequence comes back to
+        ' the first candidate, every code it reaches being in use.
+        Do Until FncJAN_Get(intJan_Head, lngJAN)
+            If mlngCd = lngFirst Then Throw New Exception("商品CDを自動採番することができません。")
+            If lngFirst = 0 Then lngFirst = mlngCd
+        Loop
 
         FncAuto_JAN_Get = lngJAN
 
@@ -187,6 +191,7 @@ Partial Public Class mclsSYOHN
             If drdMate.Read = True Then
                 FncAuto_JAN_Get = drdMate("CD")
             End If
+            drdMate.Close()
         End If
         ' When no CD exists in the range, the search starts from janFrom.
         If FncAuto_JAN_Get = 0 Then FncAuto_JAN_Get = janFrom
