@@ -17,7 +17,8 @@ Partial Public Class mclsSYOHN
     '  備考：
     '===============================================
     Public Sub sub店間コピー_SQL(ByRef strSQL As String)
-
+        ' One reading of the clock feeds SETDATE, KOSDATE and KOSTIME.
+        Dim dtmNow As DateTime = Now
 
         ' Any text the caller passed in is discarded. This method only builds the statement, and
         ' the caller runs it. The change-history routine is called here with 1 once the text is
@@ -246,13 +247,13 @@ Partial Public Class mclsSYOHN
         ' rather than carrying over the source's dates.
         strSQL = "" & strSQL & " , 0 " 'UDATE
         ' The date is inlined as eight unquoted digits, so the database receives it as a number.
-        strSQL = "" & strSQL & " , " & Format(Now, "yyyyMMdd") 'SETDATE
+        strSQL = "" & strSQL & " , " & Format(dtmNow, "yyyyMMdd") 'SETDATE
         strSQL = "" & strSQL & " , 0 " 'HENDATE
         strSQL = "" & strSQL & " , 0 " 'DELDATE
-        strSQL = "" & strSQL & " , " & Format(Now, "yyyyMMdd") 'KOSDATE
+        strSQL = "" & strSQL & " , " & Format(dtmNow, "yyyyMMdd") 'KOSDATE
         ' An unquoted value loses its leading zero, so 9:05:07 formats as 090507 and is stored as
-        ' 90507. Now is read separately for SETDATE, KOSDATE and KOSTIME.
-        strSQL = "" & strSQL & " , " & Format(Now, "HHmmss") 'KOSTIME
+        ' 90507.
+        strSQL = "" & strSQL & " , " & Format(dtmNow, "HHmmss") 'KOSTIME
         strSQL = "" & strSQL & " ,TNMTNO  "
         strSQL = "" & strSQL & " ,PGMID   "
         strSQL = "" & strSQL & " , 0 " 'SSDATE
