@@ -424,7 +424,7 @@ Partial Public Class mclsSYOHN
         End If
 
         '接続クローズ
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
         Return blnRtn
 

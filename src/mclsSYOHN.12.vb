@@ -114,7 +114,7 @@ Partial Public Class mclsSYOHN
             End With
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
         Return blnRET
     End Function
@@ -231,7 +231,7 @@ Partial Public Class mclsSYOHN
             blnRET = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -326,7 +326,7 @@ Partial Public Class mclsSYOHN
             blnRET = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -423,7 +423,7 @@ Partial Public Class mclsSYOHN
             blnRET = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -519,7 +519,7 @@ Partial Public Class mclsSYOHN
             blnRET = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -632,7 +632,7 @@ Partial Public Class mclsSYOHN
             blnRET = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 

@@ -565,7 +565,7 @@ Partial Public Class mclsSYOHN
         End If
 
         ' The reader is closed on both the success and failure paths.
-        Call drdMate.Close()
+        If drdMate IsNot Nothing Then Call drdMate.Close()
 
 	End Function
 
@@ -610,7 +610,7 @@ Partial Public Class mclsSYOHN
             End With
         End If
 
-        Call drdMate.Close()
+        If drdMate IsNot Nothing Then Call drdMate.Close()
 
 	End Function
 
@@ -654,7 +654,7 @@ Partial Public Class mclsSYOHN
             End With
         End If
 
-        Call drdMate.Close()
+        If drdMate IsNot Nothing Then Call drdMate.Close()
 
     End Function
 

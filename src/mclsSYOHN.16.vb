@@ -410,7 +410,7 @@ Partial Public Class mclsSYOHN
 
         ' The reader is closed on both the found and the not-found path, so drdMate can be used
         ' again by the next query.
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
     End Function
 	

@@ -405,7 +405,7 @@ Partial Public Class mclsSYOHN
                 End While
             End With
         End If
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
         ' This is True whenever the query ran, even if it returned no rows, so an empty result
         ' cannot be told apart from a full one by this value alone.
         Return blnRtn

@@ -70,7 +70,7 @@ Partial Public Class mclsSYOHN
             mblnRet = False
         End Try
 
-        If drdMate.IsClosed = False Then drdMate.Close()
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()
 
         'サブルーチンの戻り値（True or False）を返す
         Return mblnRet
@@ -127,7 +127,7 @@ Partial Public Class mclsSYOHN
             mblnRet = False
         End Try
 
-        If drdMate.IsClosed = False Then drdMate.Close()
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()
 
         'サブルーチンの戻り値（True or False）を返す
         Return mblnRet

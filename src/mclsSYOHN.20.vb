@@ -534,7 +534,7 @@ Partial Public Class mclsSYOHN
             End With
         End If
         ' The reader is closed after both the found and the not-found outcome.
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
     End Function
     '2017/08/24 MOD START テンポラリーテーブルの作成数制限解消のため
     ''' <summary>
@@ -596,7 +596,7 @@ Partial Public Class mclsSYOHN
             End With
         End If
         ' The reader is closed whether or not the count was read.
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
         ' The result is the number of matching SYOHN rows in the given store, group range and
         ' department range.

@@ -106,7 +106,7 @@ Partial Public Class mclsSYOHN
         ' drdMate is a single field shared by every query method in the class. It is closed
         ' here, outside the Try, on both the success and failure paths before the next call
         ' reuses it.
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -170,7 +170,7 @@ Partial Public Class mclsSYOHN
             blnRtn = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -275,7 +275,7 @@ Partial Public Class mclsSYOHN
             blnRtn = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -380,7 +380,7 @@ Partial Public Class mclsSYOHN
             blnRtn = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -432,7 +432,7 @@ Partial Public Class mclsSYOHN
             blnRtn = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -669,7 +669,7 @@ Partial Public Class mclsSYOHN
             blnRtn = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 

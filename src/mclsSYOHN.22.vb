@@ -377,7 +377,7 @@ Partial Public Class mclsSYOHN
             End With
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
         Return blnCheck
 

@@ -358,7 +358,7 @@ Partial Public Class mclsSYOHN
                 End If
             End With
         End If
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
 
     End Function
@@ -503,7 +503,7 @@ Partial Public Class mclsSYOHN
             blnFLG = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -575,7 +575,7 @@ Partial Public Class mclsSYOHN
                 End If
             End With
         End If
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
         '---------------------------------------------------------------
         'PHASEⅡ Change 2008.03.23───↑↑↑
         '---------------------------------------------------------------
@@ -643,7 +643,7 @@ Partial Public Class mclsSYOHN
             Fnc品番カラーサイズ_Check = 0
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
         '==========================================================================================
         ' END
@@ -725,7 +725,7 @@ Partial Public Class mclsSYOHN
 
         End If
 
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
     End Function
 

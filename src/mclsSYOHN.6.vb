@@ -47,7 +47,7 @@ Partial Public Class mclsSYOHN
             Bln_Ret = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -98,7 +98,7 @@ Partial Public Class mclsSYOHN
             Bln_Ret = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -264,7 +264,7 @@ Partial Public Class mclsSYOHN
             Bln_Ret = False
         End Try
         '閉じる？
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
         Fnc原価０仕入明細_Get = Bln_Ret
@@ -383,7 +383,7 @@ Partial Public Class mclsSYOHN
             Bln_Ret = False
         End Try
         '閉じる？
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
         Fnc原価０売価０_Get = Bln_Ret
@@ -492,7 +492,7 @@ Partial Public Class mclsSYOHN
             End With
 
         End If
-        Call drdMate.Close()
+        If drdMate IsNot Nothing Then Call drdMate.Close()
 
     End Function
     '20200309 HDTSITZM追加【Ｈ－７６６２ＤＫ】
@@ -546,7 +546,7 @@ Partial Public Class mclsSYOHN
             Bln_Ret = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 
@@ -605,7 +605,7 @@ Partial Public Class mclsSYOHN
             Bln_Ret = False
         End Try
 
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 

@@ -508,7 +508,7 @@ Partial Public Class mclsSYOHN
             Fnc商品速報在庫取得 = False
         End Try
 
-        If drdMate.IsClosed = False Then drdMate.Close()
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()
 
     End Function
 #End Region
@@ -658,7 +658,7 @@ Partial Public Class mclsSYOHN
             Fnc商品速報在庫取得_CLASS = False
         End Try
 
-        If drdMate.IsClosed = False Then drdMate.Close()
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()
 
     End Function
 #End Region

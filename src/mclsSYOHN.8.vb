@@ -261,7 +261,7 @@ Partial Public Class mclsSYOHN
             mobjcommDB.psbログ出力ERR(mstrPGMID, strSQL, Nothing)
             Fnc店間移動対象_Get = False
         End Try
-        If Not drdMate.IsClosed Then drdMate.Close()
+        If drdMate IsNot Nothing AndAlso Not drdMate.IsClosed Then drdMate.Close()
     End Function
     ''' <summary>
     ''' Same query as Fnc店間移動対象_Get. It also returns in strWhere the same filters written against
@@ -358,7 +358,7 @@ Partial Public Class mclsSYOHN
             mobjcommDB.psbログ出力ERR(mstrPGMID, strSQL, Nothing)
             Fnc店間移動対象_Get2 = False
         End Try
-        If Not drdMate.IsClosed Then drdMate.Close()
+        If drdMate IsNot Nothing AndAlso Not drdMate.IsClosed Then drdMate.Close()
 
     End Function
     ''' <summary>
@@ -396,7 +396,7 @@ Partial Public Class mclsSYOHN
                 End If
             End With
         End If
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
     End Function
 
@@ -452,7 +452,7 @@ Partial Public Class mclsSYOHN
                 End If
             End With
         End If
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
     End Function
     ''' <summary>
@@ -523,7 +523,7 @@ Partial Public Class mclsSYOHN
             mobjcommDB.psbログ出力ERR(mstrPGMID, strSQL, Nothing)
             Fnc在庫取得_ALL = False
         End Try
-        If Not drdMate.IsClosed Then drdMate.Close()
+        If drdMate IsNot Nothing AndAlso Not drdMate.IsClosed Then drdMate.Close()
 
     End Function
 
@@ -565,7 +565,7 @@ Partial Public Class mclsSYOHN
             mobjcommDB.psbログ出力ERR(mstrPGMID, strSQL, Nothing)
             Fnc店舗規格商品_DataTable_Get = False
         End Try
-        If Not drdMate.IsClosed Then drdMate.Close()
+        If drdMate IsNot Nothing AndAlso Not drdMate.IsClosed Then drdMate.Close()
     End Function
 
 End Class

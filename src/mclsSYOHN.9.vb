@@ -250,7 +250,7 @@ Partial Public Class mclsSYOHN
         End Try
 
         'DataReader-Close
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()
         End If
 

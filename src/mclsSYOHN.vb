@@ -256,7 +256,7 @@ Partial Public Class mclsSYOHN
                 End If
             End With
         End If
-        drdMate.Close()
+        If drdMate IsNot Nothing Then drdMate.Close()
 
         ' This returns whether the query ran, not whether a row was found. A found row leaves
         ' mstrSyohn_Name non-empty, because NVL turns a null NM into a single space.

@@ -114,4 +114,16 @@ Public Class J18_ListTests
         Assert.Contains("SELECT NOCOL FROM SYOHN", IO.File.ReadAllText(IO.Path.ChangeExtension(obj.mobjcommDB.mstrPATH, ".log")))
     End Sub
 
+    <Fact>
+    Public Sub 最初の検索が失敗してもFalseを返す()
+        Dim obj As mclsSYOHN = fncConnect()
+        obj.mintKaisya = 1
+        Dim tbl As New DataTable
+        Assert.False(obj.FncSQL_DataTable_Get_条件_2(tbl, " AND NOCOL = 1", "", ""))
+        ' The connection is lost.
+        obj.mcnnMate.Close()
+        Assert.False(obj.FncSQL_DataTable_Get_条件(tbl, 1, 0, 9, 0, 9999))
+        Assert.False(obj.FncSQL_DataTable_Get_条件_100(tbl, 1, 0, 9, 0, 9999))
+    End Sub
+
 End Class

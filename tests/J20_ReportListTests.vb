@@ -113,4 +113,11 @@ Public Class J20_ReportListTests
         Assert.Equal("100", fncCol(dt, "CD"))
     End Sub
 
+    <Fact>
+    Public Sub 接続が切れていればFalse()
+        Dim obj As mclsSYOHN = fncData()
+        obj.mcnnMate.Close()
+        Assert.False(obj.FncFollow_Data_Get(New DataTable, 2, 5))
+    End Sub
+
 End Class
