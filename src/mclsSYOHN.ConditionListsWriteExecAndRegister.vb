@@ -163,21 +163,21 @@ Partial Public Class mclsSYOHN
             mtrnOracle.Commit()
 
             '処理結果記録 
-            If int処理 = 1 Then
+            If int処理 = C_新規 Then
                 mobjcommDB.psbログ出力("clsSYOHN,店舗ｺｰﾄﾞ:" & Format(mudtSYOHN(0).mintTENPO, "00000") & _
                     " 商品ｺｰﾄﾞ:" & Format(mudtSYOHN(0).mlngCD, "00000000000000") & _
                     " を商品マスターに新規登録しました。 担当者:" & Format(mlngTANTO, "00000"))
-            ElseIf int処理 = 2 Then
+            ElseIf int処理 = C_変更 Then
                 mobjcommDB.psbログ出力("clsSYOHN,店舗ｺｰﾄﾞ:" & Format(mudtSYOHN(0).mintTENPO, "00000") & _
                     " 商品ｺｰﾄﾞ:" & Format(mudtSYOHN(0).mlngCD, "00000000000000") & _
                     " を商品マスターに変更登録しました。 担当者:" & Format(mlngTANTO, "00000"))
 
-            ElseIf int処理 = 3 Then
+            ElseIf int処理 = C_削除 Then
                 mobjcommDB.psbログ出力("clsSYOHN,店舗ｺｰﾄﾞ:" & Format(mudtSYOHN(0).mintTENPO, "00000") & _
                     " 商品ｺｰﾄﾞ:" & Format(mudtSYOHN(0).mlngCD, "00000000000000") & _
                     " を商品マスターから削除しました。   担当者:" & Format(mlngTANTO, "00000"))
 
-            ElseIf int処理 = 9 Then
+            ElseIf int処理 = C_ReportClear Then
                 mobjcommDB.psbログ出力("clsSYOHN,商品マスターのレポートコードを " & Format(lngRecordCnt, "#0") & " 件クリアーしました。 担当者:" & Format(mlngTANTO, "00000"))
 
             End If
@@ -210,7 +210,7 @@ Partial Public Class mclsSYOHN
         subSYOHN_Insert_SQL(strSQL)
 
         '新規SQL実行（新規）
-        fnc商品_新規 = fncsql_write_Exec(1, strSQL)    '商品マスターに新規登録
+        fnc商品_新規 = fncsql_write_Exec(C_新規, strSQL)    '商品マスターに新規登録
 
         '変更履歴ﾃﾞｰﾀ　新規処理
         If fnc商品_新規 = True Then

@@ -370,7 +370,7 @@ Partial Public Class mclsSYOHN
 		strWRITE_SQL = strWRITE_SQL & "   AND   MAKER BETWEEN " & intS_Maker & " AND " & intE_Maker
 		strWRITE_SQL = strWRITE_SQL & "   AND   REPOT BETWEEN " & intS_Repot & " AND " & intE_Repot
 
-		blnWk = fncSQL_write_Exec(9, strWRITE_SQL)
+		blnWk = fncSQL_write_Exec(C_ReportClear, strWRITE_SQL)
 
 		Return blnWk
 	End Function

@@ -227,7 +227,7 @@ Partial Public Class mclsSYOHN
 
         Select Case intMode
 
-            Case 1  '更新処理
+            Case e_SS.Main  '更新処理
 
                 ' The delete must succeed before anything is written; if it fails, no write runs
                 ' and the result is False. If the write then fails, the row stays removed, because
@@ -243,7 +243,7 @@ Partial Public Class mclsSYOHN
                     blnRtn = False
                 End If
 
-            Case 2  '削除々備(通常モード)
+            Case e_SS.UpdateOrDelete  '削除々備(通常モード)
 
 
                 If FncSSyohn_Delete_Link() = True Then
@@ -263,7 +263,7 @@ Partial Public Class mclsSYOHN
                     blnRtn = False
                 End If
 
-            Case 3  '通常々品削除(削除々備モード)   
+            Case e_SS.Delete  '通常々品削除(削除々備モード)   
 
                 If FncSSyohn_Delete_Link() = True Then
                     '商品変更履歴へ書込み  

@@ -21,7 +21,7 @@ Partial Public Class mclsSYOHN
 
         Call subSYOHN_Delete_SQL(strSQL)                                                '削除SQL
 
-        fnc商品_削除 = fncsql_write_Exec(3, strSQL)
+        fnc商品_削除 = fncsql_write_Exec(C_削除, strSQL)
     End Function
 
     Sub subSYOHN_Delete_SQL(ByRef strSQL As String)
@@ -45,7 +45,7 @@ Partial Public Class mclsSYOHN
 
         Call subSYOHN_UpDate_SQL(strSQL)   'SQL
 
-        fnc商品_変更 = fncsql_write_Exec(2, strSQL)
+        fnc商品_変更 = fncsql_write_Exec(C_変更, strSQL)
 
         ' The change history runs only after a successful update, and its result becomes the
         ' return value. An update that succeeds but whose history step fails still returns False.
