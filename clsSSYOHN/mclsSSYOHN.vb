@@ -75,7 +75,6 @@ Public Class mclsSSYOHN
     Public Function FncSQL_write_Exec_No(ByVal strSQL As String) As Boolean
 
         Dim cmdMate As OracleCommand = New OracleCommand()
-        Dim intRec As Integer
 
         Try
             With cmdMate
@@ -86,7 +85,7 @@ Public Class mclsSSYOHN
 
             cmdMate.Transaction = mtrnOracle
 
-            intRec = cmdMate.ExecuteNonQuery()
+            cmdMate.ExecuteNonQuery()
 
             FncSQL_write_Exec_No = True
 

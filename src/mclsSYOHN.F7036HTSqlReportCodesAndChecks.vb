@@ -312,7 +312,6 @@ Partial Public Class mclsSYOHN
 	''' and size are also filtered, depending on mintColorSelect and mintSizeSelect.
 	''' </summary>
 	Public Function FncReportCode_Set(ByVal intS_Maker As Integer, ByVal intE_Maker As Integer, ByVal strS_Hinban As String, ByVal strE_Hinban As String, ByVal intS_ColorNo As Integer, ByVal intE_ColorNO As Integer, ByVal strS_ColorNM As String, ByVal strE_ColorNM As String, ByVal intS_SizeNo As Integer, ByVal intE_SizeNO As Integer, ByVal strS_SizeNM As String, ByVal strE_SizeNM As String, ByVal intReport As Integer) As Integer
-        Dim blnWk As Boolean = True
         Dim strWRITE_SQL As String = ""
         strWRITE_SQL = strWRITE_SQL & " UPDATE SYOHN SET "
         strWRITE_SQL = strWRITE_SQL & "       REPOT = " & intReport
@@ -532,10 +531,8 @@ Partial Public Class mclsSYOHN
 		' Looks up the product code in any store of the company, with no store or delete-date
 		' condition.
 		Dim strSQL As String
-		Dim strPGID As String
 
 		strSQL = ""
-		strPGID = mstrPGMID
 		fncSyohn_Check_All = False
 
 		strSQL = " SELECT "
@@ -575,10 +572,8 @@ Partial Public Class mclsSYOHN
 		' Looks up the product code for the company. The store condition depends on
 		' mintSyohnTenpoLock and mintTenpo.
 		Dim strSQL As String
-		Dim strPGID As String
 
 		strSQL = ""
-		strPGID = mstrPGMID
 		fncSyohn_Check = False
 
 		strSQL = " SELECT "
@@ -618,10 +613,8 @@ Partial Public Class mclsSYOHN
 
 		' Works like fncSyohn_Check, but a product whose DELDATE is set is treated as not found.
 		Dim strSQL As String
-		Dim strPGID As String
 
 		strSQL = ""
-		strPGID = mstrPGMID
 		fncSyohn_Check_NoDelete = False
 
 		strSQL = " SELECT "

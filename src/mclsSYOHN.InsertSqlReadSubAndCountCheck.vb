@@ -480,9 +480,7 @@ Partial Public Class mclsSYOHN
     '****************************************************************************
     Public Function fnc商品_get_sub() As Boolean
         Dim strSQL As String            'SQL文
-        Dim strPGMNAME As String        'プログラム名(デバック用)
         strSQL = ""
-        strPGMNAME = mstrPGMID
 
         ' The result stays False unless the query runs and returns a row.
         fnc商品_get_sub = False
@@ -555,9 +553,7 @@ Partial Public Class mclsSYOHN
             intTENPO = 0
         End If
         Dim strSQL As String
-        Dim strPGMNAME As String
         strSQL = ""
-        strPGMNAME = mstrPGMID
         Dim result As Boolean = True    'ファンクションリターン値
         Dim intCount As Integer = 0
 

@@ -370,7 +370,6 @@ Partial Public Class mclsSYOHN
     ''' </summary>
     Function FncSQL_write_Exec_No(ByVal strSQL As String) As Boolean
 
-        Dim intRec As Integer
 
         Try
             With mcmdMate
@@ -381,7 +380,7 @@ Partial Public Class mclsSYOHN
 
             mcmdMate.Transaction = mtrnOracle
 
-            intRec = mcmdMate.ExecuteNonQuery()
+            mcmdMate.ExecuteNonQuery()
 
             FncSQL_write_Exec_No = True
 
@@ -522,7 +521,6 @@ Partial Public Class mclsSYOHN
         '   戻り値：true/false
         '**********************************************************
         Dim strSQL As String = ""
-        Dim strPGMID = mstrPGMID
         fnc商品_Get_選択 = False
 
         '---------------------------------------------------------------

@@ -23,7 +23,6 @@ Partial Public Class mclsSYOHN
         '************************************************************************************************
         Dim strSQLBuf As String = ""
 
-        Dim strFncNm As String = mstrPGMID
         Dim blnRtn As Boolean = False
         ' Next free index in mudtSYOHN; after the loop it equals the number of rows loaded.
         Dim i As Integer = 0

@@ -17,7 +17,6 @@ Partial Public Class mclsSYOHN
 	Public Function fnc商品_get() As Boolean
 		
         Dim strSQL As String
-        Dim strFUNCNAME As String = mstrPGMID
 		
         'パラメータ設定
         strSQL = ""

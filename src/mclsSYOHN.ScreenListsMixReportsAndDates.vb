@@ -547,13 +547,6 @@ Partial Public Class mclsSYOHN
     ''' </summary>
     Public Sub subミックス検索(ByRef strSQL As String)
 
-        'プロシージャ名格納用
-        Dim strProcName As String = mstrPGMID
-
-        Dim blnRtn As Boolean = False
-
-        Dim intStartLine As Integer = 0
-
         strSQL = " SELECT "
         strSQL = strSQL & "  NVL(CD      ,0  )  AS CD"
         strSQL = strSQL & " ,NVL(NM      ,' ')  AS NM"

@@ -191,7 +191,6 @@ Partial Public Class mclsSYOHN
     End Function
 
     Private Function FncSQL_Write_Exec_NoErr(ByVal strSQL As String) As Boolean
-        Dim lngANS As Integer
 
         Try
             With mcmdMate
@@ -204,7 +203,7 @@ Partial Public Class mclsSYOHN
             mcmdMate.Transaction = mtrnOracle
 
             '実績データ追加
-            lngANS = mcmdMate.ExecuteNonQuery()
+            mcmdMate.ExecuteNonQuery()
 
             Return True
         Catch ex As Exception

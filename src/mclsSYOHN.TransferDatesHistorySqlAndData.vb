@@ -301,7 +301,6 @@ Partial Public Class mclsSYOHN
     Function FncSyohn_Check_Tenpo() As Boolean
         Dim blnCheck As Boolean
         Dim strSQL As String = ""
-        Dim strFunctionName As String = mstrPGMID
         blnCheck = False
 
         Call sub商品_Clear_All()

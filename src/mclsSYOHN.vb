@@ -222,9 +222,7 @@ Partial Public Class mclsSYOHN
     Public Function FncSyohn_Check_Link() As Boolean
         Dim pblnExist As Boolean
         Dim pstrSQL As String = ""
-        Dim pstrCommandName As String
 
-        pstrCommandName = mstrPGMID
         FncSyohn_Check_Link = False
 
         ' The table is read through the database link in mstrLink, and the company is
