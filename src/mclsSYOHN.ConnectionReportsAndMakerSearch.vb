@@ -5,8 +5,6 @@ Imports Oracle.DataAccess.Client
 Imports clsCommDB
 
 Partial Public Class mclsSYOHN
-    'clsSYOHN.vb --- start
-    '
     Public Function FncFollow_Data_Get(ByRef dbTable As DataTable, ByVal intTenpo As Integer, ByVal intMaker As Integer) As Boolean
         Dim strSQL As String = ""
         Dim Bln_Ret As Boolean = True
@@ -612,5 +610,4 @@ Partial Public Class mclsSYOHN
         FncMakerHinban_DataTable_Get1 = Bln_Ret
 
     End Function
-    'clsSYOHN.vb --- end
 End Class

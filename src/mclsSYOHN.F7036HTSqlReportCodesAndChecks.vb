@@ -5,8 +5,6 @@ Imports Oracle.DataAccess.Client
 
 Partial Public Class mclsSYOHN
 
-	'DB取得レコードセット
-
 	''' <summary>
 	''' Builds, but does not run, an INSERT ... SELECT that copies every SYOHN row for one maker and
 	''' item number over a range of stores into SSYOHN. The result is returned through strSQL.

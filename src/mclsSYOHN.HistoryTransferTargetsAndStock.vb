@@ -5,8 +5,6 @@ Imports Oracle.DataAccess.Client
 
 Partial Public Class mclsSYOHN
 
-    '共通ＤＢアクセスクラス
-
     ''' <summary>
     ''' Writes one product-history row from the first element of mudtSYOHN only, so the array must
     ''' hold at least one element and mobjSYOHNPR must already exist. intType is stored as the

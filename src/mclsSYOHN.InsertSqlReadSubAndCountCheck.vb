@@ -4,21 +4,6 @@ Option Explicit On
 Imports Oracle.DataAccess.Client
 Partial Public Class mclsSYOHN
 
-#Region "テーブルフィールド構造体"
-    '会社コード    KAISYA    Number(2,0)
-    '商品品番    HINBAN    Varchar2(30)
-    'コロー品区分   COLONO  Number(3,0)
-    'サイズ品区分   SIZENO  Number(3,0)
-    '全店在庫     ZKOSU NUMBER(15,3)
-    '全店在庫     ZDKEI NUMBER(15,0)
-    '全店在庫     ZUKEI NUMBER(15,0)
-
-    '商品マスター構造体
-#End Region
-
-
-    'レコードセットオブジェクト
-
 #Region "商品関係"
     '************************************************************************************************
     '関数名     :subSYOHN_Insert_SQL

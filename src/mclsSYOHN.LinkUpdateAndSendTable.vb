@@ -12,10 +12,6 @@ Imports clsSYOHNPR.clsSYOHNPR
 
 Partial Public Class mclsSYOHN
 
-
-
-    '取引区分
-
 #Region "リンクサーバー"
     ''' <summary>
     ''' Doubles every single quote so the value can sit inside a quoted SQL literal; it''s is what

@@ -11,26 +11,6 @@ Imports System.Linq
 
 Partial Public Class mclsSYOHN
 
-#Region "　宣言　"
-
-    ''コネクションオブジェクトを格納
-
-    ''clsCommDB型オブジェクトを格納
-
-    ''会社コード
-    ''店舗コード
-
-    ''FKEY2 商品コード MKANRI 商品コード 管理マスター検索
-
-    ''構造体
-
-    ''コマンドオブジェクトを格納
-    ''データリーダーオブジェクトを格納
-
-    ''PGID
-
-#End Region
-
 #Region "　検索用　"
 
     ''' <summary>

@@ -7,17 +7,6 @@ Imports clsSSYOHN.clsSSYOHN
 Imports cls共通処理.cls共通処理
 
 Partial Public Class mclsSYOHN
-    'ヘッダ情報
-
-    '2014.07.15 品番補充対応 カラーを１で補充対象にするため
-    '商品サイズ対応
-
-    ' 2014.07.16 特売対応
-
-    '詳細情報
-
-    '店間補充1用
-
     ''' <summary>
     ''' Builds an INSERT ... SELECT that copies one product row into store mintTenpo. Each SELECT
     ''' expression fills the INSERT column at the same position, so both lists must keep the same
