@@ -52,9 +52,9 @@ Partial Public Class mclsSYOHN
             ' Now is read separately for each of these three columns, so a run that crosses
             ' midnight can pair the date of one moment with the time of the next. CInt drops the
             ' leading zero of HHmmss, so 09:05:03 is stored as 90503.
-            strSQL = strSQL & "  HENDATE = " & CStr(CInt(Format(Now, "yyyyMMdd")))          '変更日付
-            strSQL = strSQL & " ,KOSDATE = " & CStr(CInt(Format(Now, "yyyyMMdd")))         '最終更新日付
-            strSQL = strSQL & " ,KOSTIME = " & CStr(CInt(Format(Now, "HHmmss")))           '最終更新時間
+            strSQL = strSQL & "  HENDATE = " & CInt(Format(Now, "yyyyMMdd"))          '変更日付
+            strSQL = strSQL & " ,KOSDATE = " & CInt(Format(Now, "yyyyMMdd"))         '最終更新日付
+            strSQL = strSQL & " ,KOSTIME = " & CInt(Format(Now, "HHmmss"))           '最終更新時間
             ' DELDATE, like TNMTNO and PGMID at the end, is written whatever the flags say, so the
             ' update always carries the record's current delete mark.
             strSQL = strSQL & " ,DELDATE = " & .mintDELDATE                                  '削除日付
@@ -202,9 +202,9 @@ Partial Public Class mclsSYOHN
             strSQL = strSQL & "  WHERE "
             ' The row is chosen by the class fields mintKaisya_Link, mintTenpo and mlngCd, not by
             ' any codes held in the record, so these must be set before the call.
-            strSQL = strSQL & "        KAISYA = " & CStr(mintKaisya_Link)
-            strSQL = strSQL & "    AND TENPO  = " & CStr(mintTenpo)
-            strSQL = strSQL & "    AND CD     = " & CStr(mlngCd)
+            strSQL = strSQL & "        KAISYA = " & mintKaisya_Link
+            strSQL = strSQL & "    AND TENPO  = " & mintTenpo
+            strSQL = strSQL & "    AND CD     = " & mlngCd
 
         End With
 
@@ -299,9 +299,9 @@ Partial Public Class mclsSYOHN
 
         strSQL = strSQL & "  WHERE "
         ' The key values are integers concatenated as text, so they need no quoting.
-        strSQL = strSQL & "        KAISYA = " & CStr(mintKaisya_Link)
-        strSQL = strSQL & "    AND TENPO  = " & CStr(mintTenpo)
-        strSQL = strSQL & "    AND CD     = " & CStr(mlngCd)
+        strSQL = strSQL & "        KAISYA = " & mintKaisya_Link
+        strSQL = strSQL & "    AND TENPO  = " & mintTenpo
+        strSQL = strSQL & "    AND CD     = " & mlngCd
 
         If FncSQL_write_Exec_No(strSQL) = True Then
         Else
