@@ -16,29 +16,29 @@ Partial Public Class mclsSYOHN
         '*******************************
         '   ﾛｰｶﾙ変数
         '*******************************
-        Dim mblnRet As Boolean              'サブルーチンの戻り値（True or False）
-        Dim mstrSQL As String                   'SQL文（商品）
+        Dim blnRet As Boolean              'サブルーチンの戻り値（True or False）
+        Dim strSQL As String                   'SQL文（商品）
 
-        mblnRet = False
+        blnRet = False
 
-        mstrSQL = ""
+        strSQL = ""
 
-        mstrSQL = " SELECT NVL(A.CD, 0) AS CD, NVL(A.NM, ' ') AS NM "
+        strSQL = " SELECT NVL(A.CD, 0) AS CD, NVL(A.NM, ' ') AS NM "
 
-        mstrSQL = mstrSQL & " FROM  SYOHN A , BUMON B"
-        mstrSQL = mstrSQL & " WHERE A.KAISYA = " & mintKaisya
-        mstrSQL = mstrSQL & "   AND A.TENPO  = " & intTENPO
-        mstrSQL = mstrSQL & "   AND B.GRUP   BETWEEN " & intBUNRIFrom & " AND " & intBUNRITo
-        mstrSQL = mstrSQL & "   AND A.BUMON  BETWEEN " & intBUMONFrom & " AND " & intBUMONTo
-        mstrSQL = mstrSQL & "   AND A.KAISYA  = B.KAISYA(+) "   '会社条件追加
-        mstrSQL = mstrSQL & "   AND A.BUMON   = B.CD(+) "
-        mstrSQL = mstrSQL & " ORDER BY 1"
+        strSQL = strSQL & " FROM  SYOHN A , BUMON B"
+        strSQL = strSQL & " WHERE A.KAISYA = " & mintKaisya
+        strSQL = strSQL & "   AND A.TENPO  = " & intTENPO
+        strSQL = strSQL & "   AND B.GRUP   BETWEEN " & intBUNRIFrom & " AND " & intBUNRITo
+        strSQL = strSQL & "   AND A.BUMON  BETWEEN " & intBUMONFrom & " AND " & intBUMONTo
+        strSQL = strSQL & "   AND A.KAISYA  = B.KAISYA(+) "   '会社条件追加
+        strSQL = strSQL & "   AND A.BUMON   = B.CD(+) "
+        strSQL = strSQL & " ORDER BY 1"
 
         DBTable.Clear()
 
         Try
             With mcmdMate
-                .CommandText = mstrSQL
+                .CommandText = strSQL
                 .Connection = mcnnMate
             End With
 
@@ -47,17 +47,17 @@ Partial Public Class mclsSYOHN
             DBTable.Clear()
             DBTable.Load(drdMate, LoadOption.OverwriteChanges)
 
-            mblnRet = True
+            blnRet = True
         Catch ex As Exception
-            mobjcommDB.psbログ出力ERR(mstrPGMID, mstrSQL, Nothing)
+            mobjcommDB.psbログ出力ERR(mstrPGMID, strSQL, Nothing)
 
-            mblnRet = False
+            blnRet = False
         End Try
 
         If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()
 
         'サブルーチンの戻り値（True or False）を返す
-        Return mblnRet
+        Return blnRet
     End Function
 
     '****************************************************************************
@@ -71,31 +71,31 @@ Partial Public Class mclsSYOHN
         '*******************************
         '   ﾛｰｶﾙ変数
         '*******************************
-        Dim mblnRet As Boolean              'サブルーチンの戻り値（True or False）
-        Dim mstrSQL As String                   'SQL文（商品）
+        Dim blnRet As Boolean              'サブルーチンの戻り値（True or False）
+        Dim strSQL As String                   'SQL文（商品）
 
-        mblnRet = False
+        blnRet = False
 
-        mstrSQL = ""
+        strSQL = ""
 
-        mstrSQL = " SELECT /*+  INDEX( SYOHN     PK_SYOHN )  */ NVL(TENPO, 0) AS TENPO , "
-        mstrSQL = mstrSQL & "       NVL(BUMON, 0) AS BUMON , "
-        mstrSQL = mstrSQL & "       NVL(CD, 0)    AS CD "
-        mstrSQL = mstrSQL & " FROM  SYOHN "
-        mstrSQL = mstrSQL & " WHERE KAISYA = " & mintKaisya
+        strSQL = " SELECT /*+  INDEX( SYOHN     PK_SYOHN )  */ NVL(TENPO, 0) AS TENPO , "
+        strSQL = strSQL & "       NVL(BUMON, 0) AS BUMON , "
+        strSQL = strSQL & "       NVL(CD, 0)    AS CD "
+        strSQL = strSQL & " FROM  SYOHN "
+        strSQL = strSQL & " WHERE KAISYA = " & mintKaisya
 
         '条件追加
-        mstrSQL = mstrSQL & strTenpoSql
-        mstrSQL = mstrSQL & strKisetuSql
-        mstrSQL = mstrSQL & strDateSql
+        strSQL = strSQL & strTenpoSql
+        strSQL = strSQL & strKisetuSql
+        strSQL = strSQL & strDateSql
 
-        mstrSQL = mstrSQL & " ORDER BY 1 , 2 , 3 "
+        strSQL = strSQL & " ORDER BY 1 , 2 , 3 "
 
         DBTable.Clear()
 
         Try
             With mcmdMate
-                .CommandText = mstrSQL
+                .CommandText = strSQL
                 .Connection = mcnnMate
             End With
 
@@ -104,17 +104,17 @@ Partial Public Class mclsSYOHN
             DBTable.Clear()
             DBTable.Load(drdMate, LoadOption.OverwriteChanges)
 
-            mblnRet = True
+            blnRet = True
         Catch ex As Exception
-            mobjcommDB.psbログ出力ERR(mstrPGMID, mstrSQL, Nothing)
+            mobjcommDB.psbログ出力ERR(mstrPGMID, strSQL, Nothing)
 
-            mblnRet = False
+            blnRet = False
         End Try
 
         If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then drdMate.Close()
 
         'サブルーチンの戻り値（True or False）を返す
-        Return mblnRet
+        Return blnRet
     End Function
 
     '****************************************************************************

@@ -389,18 +389,16 @@ Partial Public Class mclsSYOHN
         ' Starts as True and is cleared only when the executed statement reports failure. So
         ' an intMode outside the three cases runs nothing and still returns True.
         Dim wRtn As Boolean = True
-        ' Despite its name, wTBL receives the full SQL text from the builder, not a table
-        ' name.
-        Dim wTBL As String = ""
+        Dim strSQL As String = ""
 
         ' Each mode passes a different second argument to the builder: Main passes 1, Delete
         ' passes 3, and UpdateOrDelete passes 2 or 4 depending on the delete date.
         Select Case intMode
             Case e_SS.Main
-                Call subSyohn_To_SYOHNpr_Link_SQL(wTBL, 1)
+                Call subSyohn_To_SYOHNpr_Link_SQL(strSQL, 1)
                 ' The result depends only on FncSQL_write_Exec_No's return value. Anything it
                 ' throws is not caught here.
-                If Not FncSQL_write_Exec_No(wTBL) Then
+                If Not FncSQL_write_Exec_No(strSQL) Then
                     wRtn = False
                 End If
 
@@ -409,16 +407,16 @@ Partial Public Class mclsSYOHN
                 ' already hold at least one element, because an unset or empty array throws
                 ' here before any SQL is built.
                 If mudtSYOHN(0).mintDELDATE = 0 Then
-                    Call subSyohn_To_SYOHNpr_Link_SQL(wTBL, 2)
+                    Call subSyohn_To_SYOHNpr_Link_SQL(strSQL, 2)
                 Else
-                    Call subSyohn_To_SYOHNpr_Link_SQL(wTBL, 4)
+                    Call subSyohn_To_SYOHNpr_Link_SQL(strSQL, 4)
                 End If
-                If Not FncSQL_write_Exec_No(wTBL) Then
+                If Not FncSQL_write_Exec_No(strSQL) Then
                     wRtn = False
                 End If
             Case e_SS.Delete
-                Call subSyohn_To_SYOHNpr_Link_SQL(wTBL, 3)
-                If Not FncSQL_write_Exec_No(wTBL) Then
+                Call subSyohn_To_SYOHNpr_Link_SQL(strSQL, 3)
+                If Not FncSQL_write_Exec_No(strSQL) Then
                     wRtn = False
                 End If
         End Select

@@ -181,13 +181,13 @@ Partial Public Class mclsSYOHN
     End Function
     ''JAN自動採番（範囲指定）
     Public Function FncAuto_JAN_Get(janFrom As Long, janTo As Long) As Long
-        Dim psb As String = "SELECT"
-        psb = psb & "  NVL(MAX(CD)   ,0   ) AS CD "
-        psb = psb & " FROM SYOHN"
-        psb = psb & "      WHERE KAISYA  =  " & mintKaisya
-        psb = psb & "        AND CD BETWEEN " & janFrom & " AND " & janTo
+        Dim pstrSQL As String = "SELECT"
+        pstrSQL = pstrSQL & "  NVL(MAX(CD)   ,0   ) AS CD "
+        pstrSQL = pstrSQL & " FROM SYOHN"
+        pstrSQL = pstrSQL & "      WHERE KAISYA  =  " & mintKaisya
+        pstrSQL = pstrSQL & "        AND CD BETWEEN " & janFrom & " AND " & janTo
         FncAuto_JAN_Get = 0
-        If fncSQL_Read_Exec(psb) = True Then
+        If fncSQL_Read_Exec(pstrSQL) = True Then
             If drdMate.Read = True Then
                 FncAuto_JAN_Get = drdMate("CD")
             End If
