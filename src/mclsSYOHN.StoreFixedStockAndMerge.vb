@@ -305,26 +305,26 @@ Partial Public Class mclsSYOHN
         ' statement agree.
         dtmNow = Now
 
-        ' 行転送用にカラムを変更（共有のカラム一覧は変えず、同名のローカルの写しを変える）
-        Dim mstrColNmSyhSelMrg As String = Me.mstrColNmSyhSelMrg, mstrColNmSyhUpdMrg As String = Me.mstrColNmSyhUpdMrg, mstrColNmSyhInsMrg As String = Me.mstrColNmSyhInsMrg
-        mstrColNmSyhSelMrg = mstrColNmSyhSelMrg.Replace("C.TENPO", mintTenpo.ToString() + " AS TENPO ")
+        ' 行転送用にカラムを変更（共有のカラム一覧は変えず、ローカルの写しを変える）
+        Dim strColNmSyhSelMrg As String = mstrColNmSyhSelMrg, strColNmSyhUpdMrg As String = mstrColNmSyhUpdMrg, strColNmSyhInsMrg As String = mstrColNmSyhInsMrg
+        strColNmSyhSelMrg = strColNmSyhSelMrg.Replace("C.TENPO", mintTenpo.ToString() + " AS TENPO ")
 
         ' 日付項目以外は取得してきたコードを利用する
-        mstrColNmSyhUpdMrg = mstrColNmSyhUpdMrg.Replace("A.SETDATE = B.SETDATE,", "")
-        mstrColNmSyhUpdMrg = mstrColNmSyhUpdMrg.Replace("A.HENDATE = B.HENDATE,", "")
-        mstrColNmSyhUpdMrg = mstrColNmSyhUpdMrg.Replace("A.DELDATE = B.DELDATE,", "")
-        mstrColNmSyhUpdMrg = mstrColNmSyhUpdMrg.Replace("A.UDATE = B.UDATE,", "A.UDATE = 0, ")
-        mstrColNmSyhUpdMrg = mstrColNmSyhUpdMrg.Replace("A.SSDATE = B.SSDATE,", "A.SSDATE = 0, ")
-        mstrColNmSyhUpdMrg = mstrColNmSyhUpdMrg.Replace("A.ESDATE = B.ESDATE,", "A.ESDATE = 0, ")
+        strColNmSyhUpdMrg = strColNmSyhUpdMrg.Replace("A.SETDATE = B.SETDATE,", "")
+        strColNmSyhUpdMrg = strColNmSyhUpdMrg.Replace("A.HENDATE = B.HENDATE,", "")
+        strColNmSyhUpdMrg = strColNmSyhUpdMrg.Replace("A.DELDATE = B.DELDATE,", "")
+        strColNmSyhUpdMrg = strColNmSyhUpdMrg.Replace("A.UDATE = B.UDATE,", "A.UDATE = 0, ")
+        strColNmSyhUpdMrg = strColNmSyhUpdMrg.Replace("A.SSDATE = B.SSDATE,", "A.SSDATE = 0, ")
+        strColNmSyhUpdMrg = strColNmSyhUpdMrg.Replace("A.ESDATE = B.ESDATE,", "A.ESDATE = 0, ")
 
-        mstrColNmSyhInsMrg = mstrColNmSyhInsMrg.Replace("B.SETDATE", dtmNow.ToString("yyyyMMdd"))
-        mstrColNmSyhInsMrg = mstrColNmSyhInsMrg.Replace("B.HENDATE", "0")
-        mstrColNmSyhInsMrg = mstrColNmSyhInsMrg.Replace("B.DELDATE", "0")
-        mstrColNmSyhInsMrg = mstrColNmSyhInsMrg.Replace("B.KOSDATE", dtmNow.ToString("yyyyMMdd"))
-        mstrColNmSyhInsMrg = mstrColNmSyhInsMrg.Replace("B.KOSTIME", dtmNow.ToString("HHmmss"))
-        mstrColNmSyhInsMrg = mstrColNmSyhInsMrg.Replace("B.UDATE", "0")
-        mstrColNmSyhInsMrg = mstrColNmSyhInsMrg.Replace("B.SSDATE", "0")
-        mstrColNmSyhInsMrg = mstrColNmSyhInsMrg.Replace("B.ESDATE", "0")
+        strColNmSyhInsMrg = strColNmSyhInsMrg.Replace("B.SETDATE", dtmNow.ToString("yyyyMMdd"))
+        strColNmSyhInsMrg = strColNmSyhInsMrg.Replace("B.HENDATE", "0")
+        strColNmSyhInsMrg = strColNmSyhInsMrg.Replace("B.DELDATE", "0")
+        strColNmSyhInsMrg = strColNmSyhInsMrg.Replace("B.KOSDATE", dtmNow.ToString("yyyyMMdd"))
+        strColNmSyhInsMrg = strColNmSyhInsMrg.Replace("B.KOSTIME", dtmNow.ToString("HHmmss"))
+        strColNmSyhInsMrg = strColNmSyhInsMrg.Replace("B.UDATE", "0")
+        strColNmSyhInsMrg = strColNmSyhInsMrg.Replace("B.SSDATE", "0")
+        strColNmSyhInsMrg = strColNmSyhInsMrg.Replace("B.ESDATE", "0")
 
         ' Only builds the text into strSQL; the caller executes it.
         strSQL = " MERGE INTO SYOHN A " & vbCrLf
@@ -333,17 +333,17 @@ Partial Public Class mclsSYOHN
         strSQL += "    ( " & vbCrLf
         ' strwhere is appended verbatim after the alias C, so it must start with WHERE and use
         ' that alias to pick the source rows.
-        strSQL += "      SELECT " & mstrColNmSyhSelMrg & " FROM SYOHN C " & strwhere & vbCrLf
+        strSQL += "      SELECT " & strColNmSyhSelMrg & " FROM SYOHN C " & strwhere & vbCrLf
         strSQL += "    ) B " & vbCrLf
         strSQL += "  ON ( A.KAISYA = B.KAISYA AND A.TENPO = B.TENPO AND A.CD = B.CD )  " & vbCrLf
         strSQL += "  WHEN MATCHED THEN " & vbCrLf
-        strSQL += "     UPDATE SET " & mstrColNmSyhUpdMrg & vbCrLf
+        strSQL += "     UPDATE SET " & strColNmSyhUpdMrg & vbCrLf
         strSQL += "  WHEN NOT MATCHED THEN " & vbCrLf
         strSQL += "     INSERT ( " & vbCrLf
         strSQL += "     " & mstrColNmSyhSeIns & vbCrLf
         strSQL += "     ) " & vbCrLf
         strSQL += "     VALUES ( " & vbCrLf
-        strSQL += "    " & mstrColNmSyhInsMrg & vbCrLf
+        strSQL += "    " & strColNmSyhInsMrg & vbCrLf
         strSQL += "     ) " & vbCrLf
 
     End Sub
